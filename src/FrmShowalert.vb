@@ -62,7 +62,7 @@ Public Class FrmShowAlert
             autoclose = CBool(cmdlinearg(3))
             captionRed = CBool(cmdlinearg(4))
 
-            ShowAlert(CStr(cmdlinearg(1)), CStr(cmdlinearg(2)), autoclose, captionRed)
+            ShowAlert(CStr(cmdlinearg(1)), CStr(cmdlinearg(2)), If(autoclose, DefaultableBoolean.True, DefaultableBoolean.False), captionRed)
         End If
 
         ' The "hh" format is 12-hour, so 11:59 gives "12:01". Tim must tick more than once a
