@@ -1,5 +1,4 @@
 Imports Infragistics.Win
-Imports WindowsApplication2
 
 ' Each test shows FrmShowAlert as the program does, with the command line it would get (index 0 is the program's path).
 Public Class FrmShowAlertTests
