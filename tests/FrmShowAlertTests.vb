@@ -74,7 +74,7 @@ Public Class FrmShowAlertTests
 
     <Fact>
     Public Sub UnreadableFlagThrowsInvalidCast()
-        ' Windows Forms hands an exception from the Load handler to Application.ThreadException.
+        ' Mono's Windows Forms hands an exception from the Load handler to Application.ThreadException.
         Dim thrown As Exception = Nothing
         Dim handler As Threading.ThreadExceptionEventHandler = Sub(sender, e) thrown = e.Exception
         AddHandler Application.ThreadException, handler
