@@ -11,13 +11,13 @@ Public Class FrmShowAlert
         Alerter.Style = DesktopAlertStyle.Office2007
         Alerter.ImageSize = New Size(0, 0)
         Alerter.CaptionAreaImageSize = New Size(0, 0)
-        Alerter.MultipleWindowDisplayStyle = CType(2, MultipleWindowDisplayStyle)
+        Alerter.MultipleWindowDisplayStyle = MultipleWindowDisplayStyle.Tiled
         Alerter.AutoCloseDelay = 7000
-        Alerter.AnimationSpeed = Infragistics.Win.Misc.AnimationSpeed.Fast
+        Alerter.AnimationSpeed = AnimationSpeed.Fast
         Alerter.AutoClose = DefaultableBoolean.True
         Alerter.AllowMove = DefaultableBoolean.False
-        Alerter.AnimationScrollDirectionAutoClose = CType(1, AnimationScrollDirection)
-        Alerter.AnimationScrollDirectionShow = CType(1, AnimationScrollDirection)
+        Alerter.AnimationScrollDirectionAutoClose = AnimationScrollDirection.BottomToTop
+        Alerter.AnimationScrollDirectionShow = AnimationScrollDirection.BottomToTop
         Alerter.CaptionAreaAppearance.BackColor = Color.LightGreen
         Alerter.CaptionAppearance.FontData.SizeInPoints = 10
         Alerter.TextAppearance.FontData.SizeInPoints = 9
