@@ -2,7 +2,7 @@ Imports Infragistics.Win.Misc
 Imports Infragistics.Win
 
 Public Class FrmShowAlert
-    Public cmdlinearg() As Object = Environment.GetCommandLineArgs
+    Public cmdlinearg() As String = Environment.GetCommandLineArgs
     Dim STtime
     Public WithEvents Alerter As New UltraDesktopAlert
     Dim showInfo As New UltraDesktopAlertShowWindowInfo
@@ -62,7 +62,7 @@ Public Class FrmShowAlert
             autoclose = CBool(cmdlinearg(3))
             captionRed = CBool(cmdlinearg(4))
 
-            ShowAlert(CStr(cmdlinearg(1)), CStr(cmdlinearg(2)), If(autoclose, DefaultableBoolean.True, DefaultableBoolean.False), captionRed)
+            ShowAlert(cmdlinearg(1), cmdlinearg(2), If(autoclose, DefaultableBoolean.True, DefaultableBoolean.False), captionRed)
         End If
 
         ' The "hh" format is 12-hour, so 11:59 gives "12:01". Tim must tick more than once a

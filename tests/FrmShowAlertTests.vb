@@ -4,7 +4,7 @@ Imports Infragistics.Win
 Public Class FrmShowAlertTests
     Implements IDisposable
 
-    Private Shared Function Started(ParamArray args() As Object) As FrmShowAlert
+    Private Shared Function Started(ParamArray args() As String) As FrmShowAlert
         Dim form As New FrmShowAlert With {.cmdlinearg = args}
         form.Show()
         Application.DoEvents()
