@@ -31,9 +31,9 @@ Public Class FrmShowAlert
         showInfo.Caption = Caption
         showInfo.Text = msg
         If Alrt_Auto_close = DefaultableBoolean.Default Then
-            ' A delay of 1000000 ms is about 16.7 minutes.
             Alerter.AutoCloseDelay = 0
         Else
+            ' A delay of 1000000 ms is about 16.7 minutes.
             Alerter.AutoCloseDelay = 1000000
         End If
         Alerter.AutoClose = Alrt_Auto_close
